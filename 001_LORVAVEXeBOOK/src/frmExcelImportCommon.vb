@@ -344,6 +344,7 @@ Partial Public Class frmExcelImportCommon
                 ' Text is set before Tag for the same reason as in BookHelp.
                 txtTemplate.Text = dr("DESC_DOC").ToString.Trim
                 txtTemplate.Tag = dr("ID_DOC").ToString.Trim
+                TemplatePrefix = dr("PREFIJO").ToString.Trim
 
                 ' Tag holds the id as a string and is converted to Integer here. A non-numeric
                 ' value raises an exception, which the empty Catch below ignores.
@@ -733,4 +734,148 @@ Partial Public Class frmExcelImportCommon
         Dim docUrl As String = String.Format("http://www.docs-portal.example/Extranet/FindDocumentation.aspx?MN={0}&FN={1}", My.Resources.AssemblyName, Name)
         Process.Start("IExplore.exe", docUrl)
     End Sub
+
+    ''' <summary>
+    ''' The screen works only when the book of the import configuration is set (ConfBook); otherwise it closes.
+    ''' </summary>
+    Private Sub frmExcelImportCommon_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        ConfBook = CLS_CONFIGIMPORTEXCEL.getBookId
+        If ConfBook <= 0 Then
+            MessageBox.Show("El sistema no esta configurado para usar esta opcion", "Aviso")
+            Me.Close()
+            Return
+        End If
+        setInputFields()
+    End Sub
+
+    ''' <summary>
+    ''' The prompts name a new book only: for an existing book they are disabled, so validateBookName skips them.
+    ''' </summary>
+    Private Sub rdoNewBook_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        grpAdditionalInfo.Enabled = rdoNewBook.Checked
+    End Sub
+
+    ''' <summary>
+    ''' Reads the first sheet of the file into DataGrid1 after the checks of btnViewFile. False, after the
+    ''' message, when the file cannot be read; DataGrid1 is then empty.
+    ''' </summary>
+    Private Function loadSheet() As Boolean
+        Dim c As Long
+        rawDataTable = Nothing
+        If txtFileName.Text.Trim.Length = 0 Then
+            MessageBox.Show("Por favor especifique el nombre del archivo Excel o DBF a visualizar")
+            Me.txtFileName.Focus()
+        ElseIf CLS_EXCEL_SUPPORT.ValidaArchivoExista(txtFileName, c) Then
+            If CLS_EXCEL_SUPPORT.isValidExcelOrDbfFile(txtFileName.Text.Trim) Then
+                getRawDataTable(txtFileName.Text.Trim, 0)
+            Else
+                MessageBox.Show("El archivo especificado no tiene un formato valido. Debe ser Excel 97-2003 o DBF")
+            End If
+        End If
+        DataGrid1.DataSource = rawDataTable
+        Return rawDataTable IsNot Nothing
+    End Function
+
+    ''' <summary>
+    ''' Continuar: reads the file, calculates the column definitions unless DataGrid2 holds this sheet's, checks the
+    ''' book name and stores the sheet's rows in the header table of a new book made with the chosen template
+    ''' (CreateBookStructure) or of the chosen existing book, whose fields are found by the names in DataGrid2.
+    ''' </summary>
+    Private Sub btnImport_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        If Not loadSheet() Then Return
+        Dim defs As DataView = TryCast(DataGrid2.DataSource, DataView)
+        If defs Is Nothing OrElse defs.Count <> rawDataTable.Columns.Count OrElse
+           defs.Cast(Of DataRowView).Any(Function(r) Not rawDataTable.Columns.Contains(r("Columna").ToString)) Then
+            CLS_EXCEL_SUPPORT.performCalcs(DataGrid1, DataGrid2)
+        End If
+        If rdoNewBook.Checked AndAlso txtTemplate.Text.Trim.Length = 0 Then
+            MessageBox.Show("Favor de especificar la plantilla comun. Presione F4 para ayuda", "Aviso")
+            Return
+        End If
+        If rdoUpdateBook.Checked Then txtBookName.Text = txtBook.Text.Trim
+        If Not validateBookName() Then Return
+
+        Dim book As New CLS_BLOQUE
+        Dim cols As New List(Of DataColumn), names As New List(Of String), types As New List(Of String)
+        If rdoNewBook.Checked Then
+            Dim included() As Integer = {}, includedTypes() As String = {}, fields As String = ""
+            Dim nIncluded As Integer, nColumns As Integer
+            If CreateBookStructure(book, CInt(txtTemplate.Tag), nIncluded, nColumns, included, fields, includedTypes) <= 0 Then Return
+            For k As Integer = 0 To nIncluded - 1
+                cols.Add(rawDataTable.Columns(DataGrid2.Item(included(k), 0).ToString))
+                names.Add(DataGrid2.Item(included(k), 2).ToString.Trim)
+                types.Add(includedTypes(k))
+            Next
+        Else
+            book = New CLS_BLOQUE(CInt(txtBook.Tag))
+            Dim fields As DataTable = book.GetAllTemplateFields
+            For i As Integer = 0 To DataGrid2.DataSource.Count - 1
+                If DataGrid2.Item(i, 1).ToString.Trim <> "Incluir" Then Continue For
+                Dim name As String = DataGrid2.Item(i, 2).ToString.Trim
+                Dim field As DataRow = fields.Rows.Cast(Of DataRow).FirstOrDefault(
+                    Function(f) String.Equals(f("columna").ToString.Trim, name, StringComparison.OrdinalIgnoreCase))
+                If field Is Nothing Then
+                    MessageBox.Show("El book no tiene el campo '" & name & "'. Favor de revisar", "Aviso")
+                    Return
+                End If
+                cols.Add(rawDataTable.Columns(DataGrid2.Item(i, 0).ToString))
+                names.Add(field("columna").ToString.Trim)
+                types.Add(field("tipocampo").ToString)
+            Next
+        End If
+
+        Try
+            Me.Cursor = Cursors.WaitCursor
+            storeRows(book, rdoUpdateBook.Checked AndAlso chkApplyZap.Checked, cols, names, types)
+            Me.Cursor = Cursors.Default
+            MessageBox.Show("Se importaron " & rawDataTable.Rows.Count & " registros al book '" & book.DES_BLOQ & "'", "Aviso")
+        Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            MessageBox.Show("Error al importar los registros: " & ex.Message, "Error")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' In one transaction: empties the book's header table when zap is set, inserts every row of the sheet (the
+    ''' cells of cols into the columns names, converted by the field types), numbers the new rows (num_doc) and
+    ''' advances the book's FOL_ACT.
+    ''' </summary>
+    Private Sub storeRows(ByVal book As CLS_BLOQUE, ByVal zap As Boolean, ByVal cols As List(Of DataColumn), ByVal names As List(Of String), ByVal types As List(Of String))
+        Dim table As String = "[" & book.TAB_ENC.Replace("]", "]]") & "]"
+        Dim sql As String = "insert into " & table & " (cve_bloq, fha_alta, usuario, actualizado, numdocpadre, blqpadre, cont_enc" &
+            String.Concat(names.Select(Function(n) ", [" & n.Replace("]", "]]") & "]")) & ") values (@bloq, GETDATE(), @usuario, 0, 0, 0, 1" &
+            String.Concat(names.Select(Function(n, k) ", @v" & k)) & ")"
+        Using cn As New SqlClient.SqlConnection([GLOBAL].CONFIG.SystemConnectionString)
+            cn.Open()
+            Using tr As SqlClient.SqlTransaction = cn.BeginTransaction
+                If zap Then Call New SqlClient.SqlCommand("delete from " & table, cn, tr).ExecuteNonQuery()
+                For Each row As DataRow In rawDataTable.Rows
+                    Dim cmd As New SqlClient.SqlCommand(sql, cn, tr)
+                    cmd.Parameters.AddWithValue("@bloq", book.CVE_BLOQ)
+                    cmd.Parameters.AddWithValue("@usuario", CONFIGURACION.gUSUARIO.Iniciales)
+                    For k As Integer = 0 To cols.Count - 1
+                        cmd.Parameters.AddWithValue("@v" & k, cellValue(row(cols(k)).ToString.Trim, types(k)))
+                    Next
+                    cmd.ExecuteNonQuery()
+                Next
+                Dim upd As New SqlClient.SqlCommand("update " & table & " set num_doc = cve_enc where num_doc is null; " &
+                    "update dbCONF_BLOQ set FOL_ACT = FOL_ACT + @n where CVE_BLOQ = @bloq", cn, tr)
+                upd.Parameters.AddWithValue("@n", rawDataTable.Rows.Count)
+                upd.Parameters.AddWithValue("@bloq", book.CVE_BLOQ)
+                upd.ExecuteNonQuery()
+                tr.Commit()
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>The cell's text as the field's type (Numero, Fecha, else text); empty or unreadable gives NULL.</summary>
+    Private Function cellValue(ByVal text As String, ByVal tipo As String) As Object
+        Dim d As Double, t As DateTime
+        If text = "" Then Return DBNull.Value
+        Select Case tipo.Trim.ToUpper
+            Case "NUMERO" : If Double.TryParse(text, Globalization.NumberStyles.Any, Nothing, d) Then Return d Else Return DBNull.Value
+            Case "FECHA" : If DateTime.TryParse(text, t) Then Return t Else Return DBNull.Value
+        End Select
+        Return text
+    End Function
 End Class

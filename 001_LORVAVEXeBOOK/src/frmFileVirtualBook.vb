@@ -731,7 +731,7 @@ Public Class frmFileVirtualBook
 
             If Not ValidaArchivoExista(txtFileName, searchId) Then
                 txtFileName.Focus()
-                Exit Sub
+                Throw New Exception("No es posible continuar sin un archivo existente")
             End If
 
 
@@ -1320,6 +1320,7 @@ Public Class frmFileVirtualBook
             Dim cve_bloq As Integer
 
             If e.Direction = Direction.Forward Then          'Ir hacia adelante en Wizard
+                e.Valid = False ' leaves the page only by closing the form once the book is made
 
                 If validateGrid() Then
                     ' cve_bloq receives the template id, not the block key.

@@ -53,7 +53,7 @@ Module Main
                     Next
 
                     For z = i + 1 To Args.Length
-                        ReDim Preserve Args2(Args2.Length)
+                        ReDim Preserve Args2(z - 2)
                         Args2(z - 2) = Args(z - 1)
                     Next
                 End If
