@@ -42,7 +42,7 @@ Namespace PROCNASA
             Name = "FRM_AYUDA_F4"
             Text = titulo
             Size = New Size(520, 400)
-            StartPosition = FormStartPosition.CenterParent
+            StartPosition = FormStartPosition.CenterScreen
             KeyPreview = True
             view = New DataView(dt)
             searchColumn = dt.Columns(campos(0)).ColumnName
@@ -65,6 +65,10 @@ Namespace PROCNASA
                     Exit For
                 End If
             Next
+        End Sub
+
+        Private Sub FRM_AYUDA_F4_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+            txtBuscar.Focus()
         End Sub
 
         Private Sub Position(ByVal index As Integer)

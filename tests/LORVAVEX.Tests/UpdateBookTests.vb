@@ -118,6 +118,7 @@ Public Class UpdateBookTests
                 If File.Exists(log) AndAlso New FileInfo(log).Length > 0 Then Exit For
                 Threading.Thread.Sleep(100)
             Next
+            Assert.True(File.Exists(log), "the browser stand-in did not record an address")
             Dim mn As String = GetType(frmUpdateBookFromBook).Assembly.GetName().Name
             Assert.Contains("?MN=" & mn & "&FN=frmUpdateBookFromBook", File.ReadAllText(log))
         Finally
