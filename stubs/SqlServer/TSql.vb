@@ -67,7 +67,8 @@ Public Module TSql
             s = $"UPDATE {m.Groups(3).Value} AS {m.Groups(4).Value} SET {sets} FROM {m.Groups(5).Value} AS {m.Groups(6).Value} WHERE {cond}"
         End If
         If Regex.IsMatch(s, "^CREATE\s+TABLE\b", Opts) Then
-            s = Regex.Replace(s, "\b(big)?int\s+identity\b(\s*\(\s*\d+\s*,\s*\d+\s*\))?(\s+not\s+null)?(\s+primary\s+key)?", "INTEGER PRIMARY KEY AUTOINCREMENT", Opts)
+            ' Declared in lower case, so that the result columns tell it from the storage class INTEGER of an expression.
+            s = Regex.Replace(s, "\b(big)?int\s+identity\b(\s*\(\s*\d+\s*,\s*\d+\s*\))?(\s+not\s+null)?(\s+primary\s+key)?", "integer PRIMARY KEY AUTOINCREMENT", Opts)
             ' Text columns compare as SQL Server's default collation does: ignoring case and trailing spaces.
             s = Regex.Replace(s, "\b(n?varchar|n?char|n?text)\b(\s*\(\s*(\d+|max)\s*\))?",
                               Function(t) t.Groups(1).Value & If(t.Groups(3).Value.ToLowerInvariant() = "max", "", t.Groups(2).Value) & " COLLATE SQLSERVER", Opts)
