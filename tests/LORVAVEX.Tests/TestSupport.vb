@@ -17,35 +17,17 @@ Public Module TestDb
         LORVAVEX.MINETRA.CoreFoundation.eBook.CONFIGURACION.gUSUARIO = LORVAVEX.PROCNASA.GLOBAL.gUsuario
     End Sub
 
-    Private Function NewCommand(ByVal cn As SqlConnection, ByVal sql As String, ByVal args() As Object) As SqlCommand
-        Dim cmd As New SqlCommand(sql, cn)
-        For i As Integer = 0 To args.Length - 1
-            cmd.Parameters.AddWithValue("@p" & i, If(args(i), DBNull.Value))
-        Next
-        Return cmd
-    End Function
-
-    ''' <summary>Runs a batch; the arguments are bound as @p0, @p1, ...</summary>
+    ''' <summary>Runs a batch; the arguments are bound as @p0, @p1, ... (through the framework's own commands).</summary>
     Public Function Exec(ByVal sql As String, ByVal ParamArray args() As Object) As Integer
-        Using cn As New SqlConnection(LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString), cmd = NewCommand(cn, sql, args)
-            cn.Open()
-            Return cmd.ExecuteNonQuery()
-        End Using
+        Return LORVAVEX.PROCNASA.DataAccess.Db.Execute(sql, args)
     End Function
 
     Public Function Query(ByVal sql As String, ByVal ParamArray args() As Object) As DataTable
-        Dim dt As New DataTable
-        Using cn As New SqlConnection(LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString), da As New SqlDataAdapter(NewCommand(cn, sql, args))
-            da.Fill(dt)
-        End Using
-        Return dt
+        Return LORVAVEX.PROCNASA.DataAccess.Db.Query(sql, args)
     End Function
 
     Public Function Scalar(ByVal sql As String, ByVal ParamArray args() As Object) As Object
-        Using cn As New SqlConnection(LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString), cmd = NewCommand(cn, sql, args)
-            cn.Open()
-            Return cmd.ExecuteScalar()
-        End Using
+        Return LORVAVEX.PROCNASA.DataAccess.Db.Scalar(sql, args)
     End Function
 
     ''' <summary>A name no earlier test used, for books and templates.</summary>
