@@ -689,27 +689,31 @@ Partial Public Class frmExcelImportCommon
 
     End Function
     Private Sub btnViewFile_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        If Not fileChecked() Then Exit Sub
+        ' The file opens outside this form, and changes count only if the user saves them
+        ' before continuing.
+        MessageBox.Show("A continuacion se abrira el archivo de Excel o DBF." & Chr(13) & Chr(10) & "Si requiere hacer modificaciones no olvide salvarlas y cerrar Excel o el programa que este usando." & Chr(13) & Chr(10) & "Al terminar presione el boton 'Continuar'", "Aviso")
+        CLS_EXCEL_SUPPORT.showExcelFile(Me.txtFileName.Text.Trim)
+    End Sub
+
+    Private Function fileChecked() As Boolean
         Dim c As Long
         If txtFileName.Text.Trim.Length = 0 Then
             MessageBox.Show("Por favor especifique el nombre del archivo Excel o DBF a visualizar")
             Me.txtFileName.Focus()
-            Return
+            Return False
         End If
 
         ' The checks run in order: name given, file exists, then Excel 97-2003 or DBF format. Only
-        ' then is the file opened.
-        If CLS_EXCEL_SUPPORT.ValidaArchivoExista(txtFileName, c) = False Then Exit Sub
+        ' then is the file opened or read.
+        If CLS_EXCEL_SUPPORT.ValidaArchivoExista(txtFileName, c) = False Then Return False
 
         If CLS_EXCEL_SUPPORT.isValidExcelOrDbfFile(txtFileName.Text.Trim) = False Then
             Windows.Forms.MessageBox.Show("El archivo especificado no tiene un formato valido. Debe ser Excel 97-2003 o DBF")
-        Else
-            ' The file opens outside this form, and changes count only if the user saves them
-            ' before continuing.
-            MessageBox.Show("A continuacion se abrira el archivo de Excel o DBF." & Chr(13) & Chr(10) & "Si requiere hacer modificaciones no olvide salvarlas y cerrar Excel o el programa que este usando." & Chr(13) & Chr(10) & "Al terminar presione el boton 'Continuar'", "Aviso")
-            CLS_EXCEL_SUPPORT.showExcelFile(Me.txtFileName.Text.Trim)
+            Return False
         End If
-
-    End Sub
+        Return True
+    End Function
 
     ''' <summary>
     ''' Viewing is possible only while a non-blank file name is entered.
@@ -756,22 +760,12 @@ Partial Public Class frmExcelImportCommon
     End Sub
 
     ''' <summary>
-    ''' Reads the first sheet of the file into DataGrid1 after the checks of btnViewFile. False, after the
+    ''' Reads the first sheet of the file into DataGrid1 after the checks of btnViewFile (fileChecked). False, after the
     ''' message, when the file cannot be read; DataGrid1 is then empty.
     ''' </summary>
     Private Function loadSheet() As Boolean
-        Dim c As Long
         rawDataTable = Nothing
-        If txtFileName.Text.Trim.Length = 0 Then
-            MessageBox.Show("Por favor especifique el nombre del archivo Excel o DBF a visualizar")
-            Me.txtFileName.Focus()
-        ElseIf CLS_EXCEL_SUPPORT.ValidaArchivoExista(txtFileName, c) Then
-            If CLS_EXCEL_SUPPORT.isValidExcelOrDbfFile(txtFileName.Text.Trim) Then
-                getRawDataTable(txtFileName.Text.Trim, 0)
-            Else
-                MessageBox.Show("El archivo especificado no tiene un formato valido. Debe ser Excel 97-2003 o DBF")
-            End If
-        End If
+        If fileChecked() Then getRawDataTable(txtFileName.Text.Trim, 0)
         DataGrid1.DataSource = rawDataTable
         Return rawDataTable IsNot Nothing
     End Function
