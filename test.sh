@@ -10,14 +10,15 @@ if ! dpkg -s $packages >/dev/null 2>&1; then
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $packages >/dev/null
 fi
 dotnet build LORVAVEX.sln -nologo -v q
-mkdir -p run/iexplore
-# The browser stand-in on the PATH (Mono runs a managed IExplore.exe found there by its bare name).
-printf '#!/bin/sh\nexec mono "%s" "$@"\n' "$PWD/stubs/IExplore/bin/Debug/net48/IExplore.exe" >run/iexplore/IExplore.exe
-chmod +x run/iexplore/IExplore.exe
+mkdir -p run/hosts
+# The browser and Excel stand-ins on the PATH, as launchers named as the code starts them.
+printf '#!/bin/sh\nexec mono "%s" "$@"\n' "$PWD/stubs/IExplore/bin/Debug/net48/IExplore.exe" >run/hosts/IExplore.exe
+printf '#!/bin/sh\nexec mono "%s" "$@"\n' "$PWD/stubs/Excel/bin/Debug/net48/EXCEL.exe" >run/hosts/EXCEL.EXE
+chmod +x run/hosts/*
 display=:${TEST_DISPLAY:-57}
 Xvfb "$display" -screen 0 1280x1024x24 >run/xvfb.log 2>&1 & xvfb=$!
 dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServerStandIn.dll --port 14333 --database run/test.db \
   --schema db/schema.sql --fresh >run/sqlserver.log 2>&1 & sql=$!
 trap 'kill $sql $xvfb 2>/dev/null || true' EXIT
 for i in $(seq 1 60); do grep -q listening run/sqlserver.log && break; sleep 0.5; done
-PATH="$PWD/run/iexplore:$PATH" DISPLAY=$display dotnet test tests/LORVAVEX.Tests/LORVAVEX.Tests.vbproj --no-build -nologo
+PATH="$PWD/run/hosts:$PATH" DISPLAY=$display dotnet test tests/LORVAVEX.Tests/LORVAVEX.Tests.vbproj --no-build -nologo

@@ -67,10 +67,10 @@ Namespace MINETRA.CoreFoundation.eBook
             End Using
         End Function
 
-        ''' <summary>Opens the file with the program the system has for it; tells the user when there is none.</summary>
+        ''' <summary>Opens the file in Excel; tells the user when Excel can't be started.</summary>
         Public Shared Sub showExcelFile(ByVal fileName As String)
             Try
-                Process.Start(fileName)
+                Process.Start("EXCEL.EXE", """" & fileName & """")
             Catch ex As Exception
                 MessageBox.Show("No es posible abrir el archivo '" & fileName & "': " & ex.Message, "Aviso")
             End Try

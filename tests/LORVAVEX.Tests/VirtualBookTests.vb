@@ -177,6 +177,34 @@ Public Class VirtualBookTests
     End Sub
 
     <Fact>
+    Public Sub Abrir_archivo_opens_the_file_in_Excel_and_a_missing_file_opens_nothing()
+        Dim log As String = Path.Combine(folder, "excel.log")
+        Environment.SetEnvironmentVariable("EXCEL_LOG", log)
+        Try
+            Using d As New Dialogs, f As New frmFileVirtualBook
+                f.Show()
+                UI.Pump()
+                NextPage(f)
+                Dim file As TextBox = UI.Find(Of TextBox)(f, "txtFileName")
+                file.Text = Path.Combine(folder, "falta.dbf")
+                UI.Find(Of Button)(f, "btnViewFile").PerformClick()
+                Assert.Equal({"El archivo '" & file.Text & "' no existe"}, d.Messages)
+                file.Text = WriteDbf("mis clientes.dbf")
+                UI.Find(Of Button)(f, "btnViewFile").PerformClick()
+                Assert.StartsWith("A continuacion se abrira el archivo de Excel o DBF.", d.Messages.Last)
+            End Using
+            For i As Integer = 1 To 100
+                If IO.File.Exists(log) AndAlso New FileInfo(log).Length > 0 Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.True(IO.File.Exists(log), "the Excel stand-in did not record a file")
+            Assert.Equal(Path.Combine(folder, "mis clientes.dbf") & Environment.NewLine, IO.File.ReadAllText(log))
+        Finally
+            Environment.SetEnvironmentVariable("EXCEL_LOG", Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Only_xls_with_the_OLE2_signature_and_dbf_with_a_fitting_header_are_valid()
         Dim dbf As String = WriteDbf("valido.dbf")
         Dim text As String = Path.Combine(folder, "texto.xls")
