@@ -15,11 +15,7 @@ case "${1:-}" in
 esac
 program=$1; shift
 [ -f "$dir/$program.exe" ] && [ -f stubs/Excel/bin/Debug/net48/EXCEL.exe ] || dotnet build LORVAVEX.sln -nologo -v q
-mkdir -p run/hosts
-# The code starts IExplore.exe and EXCEL.EXE by their bare names, so the PATH gets a launcher for each.
-printf '#!/bin/sh\nexec mono "%s" "$@"\n' "$PWD/stubs/IExplore/bin/Debug/net48/IExplore.exe" >run/hosts/IExplore.exe
-printf '#!/bin/sh\nexec mono "%s" "$@"\n' "$PWD/stubs/Excel/bin/Debug/net48/EXCEL.exe" >run/hosts/EXCEL.EXE
-chmod +x run/hosts/*
+stubs/hosts.sh
 if ! (exec 3<>/dev/tcp/127.0.0.1/14333) 2>/dev/null; then
   nohup dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServerStandIn.dll --port 14333 --database run/lorvavex.db \
     --schema db/schema.sql >run/sqlserver.log 2>&1 &

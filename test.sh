@@ -10,11 +10,7 @@ if ! dpkg -s $packages >/dev/null 2>&1; then
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $packages >/dev/null
 fi
 dotnet build LORVAVEX.sln -nologo -v q
-mkdir -p run/hosts
-# The browser and Excel stand-ins on the PATH, as launchers named as the code starts them.
-printf '#!/bin/sh\nexec mono "%s" "$@"\n' "$PWD/stubs/IExplore/bin/Debug/net48/IExplore.exe" >run/hosts/IExplore.exe
-printf '#!/bin/sh\nexec mono "%s" "$@"\n' "$PWD/stubs/Excel/bin/Debug/net48/EXCEL.exe" >run/hosts/EXCEL.EXE
-chmod +x run/hosts/*
+stubs/hosts.sh
 display=:${TEST_DISPLAY:-57}
 Xvfb "$display" -screen 0 1280x1024x24 >run/xvfb.log 2>&1 & xvfb=$!
 dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServerStandIn.dll --port 14333 --database run/test.db \

@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Reflection
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -63,6 +64,16 @@ Public Module UI
             Application.DoEvents()
         Next
     End Sub
+
+    ''' <summary>The text of the log that a host program's stand-in writes, once it is written (up to 10 s).</summary>
+    Public Function LogOf(ByVal host As String, ByVal log As String) As String
+        For i As Integer = 1 To 100
+            If File.Exists(log) AndAlso New FileInfo(log).Length > 0 Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.True(File.Exists(log), "the " & host & " stand-in did not record anything")
+        Return File.ReadAllText(log)
+    End Function
 
 End Module
 

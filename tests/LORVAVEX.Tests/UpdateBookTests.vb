@@ -114,13 +114,8 @@ Public Class UpdateBookTests
                 DoStep(d, f, False, Source(), "Clave", "Importe")
                 UI.Find(Of Button)(f, "DocumentationButton").PerformClick()
             End Using
-            For i As Integer = 1 To 100
-                If File.Exists(log) AndAlso New FileInfo(log).Length > 0 Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
-            Assert.True(File.Exists(log), "the browser stand-in did not record an address")
             Dim mn As String = GetType(frmUpdateBookFromBook).Assembly.GetName().Name
-            Assert.Contains("?MN=" & mn & "&FN=frmUpdateBookFromBook", File.ReadAllText(log))
+            Assert.Contains("?MN=" & mn & "&FN=frmUpdateBookFromBook", UI.LogOf("browser", log))
         Finally
             Environment.SetEnvironmentVariable("PATH", oldPath)
             Environment.SetEnvironmentVariable("IEXPLORE_LOG", Nothing)

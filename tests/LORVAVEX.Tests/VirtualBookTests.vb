@@ -193,12 +193,7 @@ Public Class VirtualBookTests
                 UI.Find(Of Button)(f, "btnViewFile").PerformClick()
                 Assert.StartsWith("A continuacion se abrira el archivo de Excel o DBF.", d.Messages.Last)
             End Using
-            For i As Integer = 1 To 100
-                If IO.File.Exists(log) AndAlso New FileInfo(log).Length > 0 Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
-            Assert.True(IO.File.Exists(log), "the Excel stand-in did not record a file")
-            Assert.Equal(Path.Combine(folder, "mis clientes.dbf") & Environment.NewLine, IO.File.ReadAllText(log))
+            Assert.Equal(Path.Combine(folder, "mis clientes.dbf") & Environment.NewLine, UI.LogOf("Excel", log))
         Finally
             Environment.SetEnvironmentVariable("EXCEL_LOG", Nothing)
         End Try
