@@ -77,6 +77,7 @@ Module Main
                     End If
                 Else
                     MessageBox.Show("El usuario no existe")
+                    Exit Sub
                 End If
             Else
                 ModConfig.gUsuario = LORVAVEX.PROCNASA.Classes.CLS_USUARIO.GetUsuaurioByLogin_("LORVAVEX")

@@ -86,11 +86,17 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub WrongPasswordAndUnknownReportGiveMessages()
-        Dim id As Integer = 9000 + Rnd.Next(1, 1000000000)
+    Public Sub WrongPasswordRunsNothingAndUnknownReportGivesMessage()
+        Dim id As Integer = NewReport("select LOGIN from dbUSUARIOS")
+        Dim user As String = NewUser("R4", "R")
         Using d As New Dialogs
-            Assert.Null(Run(d, id, NewUser("R4", "R"), "otra", CStr(id)))
-            Assert.Equal({"El usuario no existe", "No existe el reporte " & id}, d.Messages)
+            Assert.Null(Run(d, id, user, "otra", CStr(id)))
+            Assert.Equal({"El usuario no existe"}, d.Messages)
+        End Using
+        Dim unknown As Integer = 9000 + Rnd.Next(1, 1000000000)
+        Using d As New Dialogs
+            Assert.Null(Run(d, unknown, user, "pw", CStr(unknown)))
+            Assert.Equal({"No existe el reporte " & unknown}, d.Messages)
         End Using
     End Sub
 
