@@ -219,8 +219,8 @@ Public Class frmConsolidation
             dt.Columns.Add(dc)
             dc = New DataColumn("cta8")
             dt.Columns.Add(dc)
-            ' getAccAncestors shows its own errors and returns, so rows keep whatever descriptions
-            ' were filled before the failure and are still inserted.
+            ' getAccAncestors shows its own errors and then sets dt to Nothing, so no account is
+            ' inserted with partial descriptions.
             getAccAncestors(dt)
             Return dt
         Catch ex As Exception
@@ -296,6 +296,7 @@ Public Class frmConsolidation
             Next
         Catch ex As Exception
             MessageBox.Show("Error en funcion getAccAncestors: " & ex.Message)
+            dtNewAcc = Nothing
         End Try
     End Sub
 
@@ -309,8 +310,8 @@ Public Class frmConsolidation
     Private Sub insertNewAccounts(ByVal dt As DataTable)
         Dim i As Integer
         ' All inserts and both updates are sent as one batch wrapped in BEGIN TRAN and commit
-        ' TRAN, so they run as a single transaction.
-        Dim sqlInsert As String = "BEGIN TRAN;"
+        ' TRAN with XACT_ABORT on, so they run as a single transaction that any error rolls back.
+        Dim sqlInsert As String = "SET XACT_ABORT ON;BEGIN TRAN;"
         Dim sqlStmnt As String
         Dim strFieldNames As String = ""
         Dim sArrFieldNames(14) As String
@@ -562,7 +563,7 @@ Public Class frmConsolidation
         ' description.
         Dim book As String = CStr(sender.text)
         clave = bookHelp(book)
-        If book.Length > 0 Then
+        If clave.Length > 0 Then
             sender.text = book
             sender.tag = clave
         End If

@@ -308,7 +308,7 @@ Partial Public Class frmExcelImportCommon
 
     Private Sub BookHelp()
         Dim dt As New DataTable
-        ' Any error here is ignored without a message, and the cursor is still restored.
+        ' Any error here is shown, and the cursor is still restored.
         Try
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             dt = CLS_EXCEL_IMPORT_LIST.getAllBookList
@@ -329,6 +329,7 @@ Partial Public Class frmExcelImportCommon
                 partialName5 = book.partialName5.Trim
             End If
         Catch ex As Exception
+            MessageBox.Show("Error en funcion BookHelp: " & ex.Message, "Error")
         Finally
             Me.Cursor = System.Windows.Forms.Cursors.Default
         End Try
@@ -347,10 +348,11 @@ Partial Public Class frmExcelImportCommon
                 TemplatePrefix = dr("PREFIJO").ToString.Trim
 
                 ' Tag holds the id as a string and is converted to Integer here. A non-numeric
-                ' value raises an exception, which the empty Catch below ignores.
+                ' value, or a failure to load the prompts, raises an exception that the Catch below shows.
                 setConfFields(Me.ConfBook, Me.txtTemplate.Tag)
             End If
         Catch ex As Exception
+            MessageBox.Show("Error en funcion TemplateHelp: " & ex.Message, "Error")
         Finally
             Me.Cursor = System.Windows.Forms.Cursors.Default
         End Try
@@ -429,16 +431,15 @@ Partial Public Class frmExcelImportCommon
 
             Next
 
-            ' A box whose prompt stays empty is hidden, and validateBookName skips hidden boxes.
-            If lblField1.Text.Length = 0 Then Me.txtField1.Visible = False
-            If lblField2.Text.Length = 0 Then Me.txtField2.Visible = False
-            If lblField3.Text.Length = 0 Then Me.txtField3.Visible = False
-            If lblField4.Text.Length = 0 Then Me.txtField4.Visible = False
-            If lblField5.Text.Length = 0 Then Me.txtField5.Visible = False
+            ' A box whose prompt stays empty is hidden, and validateBookName skips hidden boxes; the
+            ' others are shown again after a template with fewer prompts.
+            Me.txtField1.Visible = lblField1.Text.Length > 0
+            Me.txtField2.Visible = lblField2.Text.Length > 0
+            Me.txtField3.Visible = lblField3.Text.Length > 0
+            Me.txtField4.Visible = lblField4.Text.Length > 0
+            Me.txtField5.Visible = lblField5.Text.Length > 0
 
-            If lblField1.Text.Length = 0 And lblField2.Text.Length = 0 And lblField3.Text.Length = 0 And lblField4.Text.Length = 0 And lblField5.Text.Length = 0 Then
-                grpAdditionalInfo.Visible = False
-            End If
+            grpAdditionalInfo.Visible = Not (lblField1.Text.Length = 0 And lblField2.Text.Length = 0 And lblField3.Text.Length = 0 And lblField4.Text.Length = 0 And lblField5.Text.Length = 0)
 
         Catch ex As Exception
             MessageBox.Show("Error en funcion setConfFields: " & ex.Message, "Error")
@@ -463,7 +464,7 @@ Partial Public Class frmExcelImportCommon
                 ' are.
                 Select Case drAyuda(tabEstAyuda).GetType
                     Case System.Type.GetType("System.String"), System.Type.GetType("System.DateTime")
-                        Ctrl.text = drAyuda(tabEstAyuda).Trim
+                        Ctrl.text = Trim(drAyuda(tabEstAyuda))
                         CveAyuda = drAyuda("NUM_DOC")
                         NumDocAyuda = Ctrl.tag
                     Case Else

@@ -102,8 +102,8 @@ Public Class frmFileVirtualBook
     ''' <summary>
     ''' Fills lstSheet and replaces dataSet. Only the .XLS extension, in any case, takes the
     ''' workbook path. Any other extension, .XLSX included, is read as a DBF: one table queried by
-    ''' file name without extension from the file's directory. Errors are only shown, so the list
-    ''' may be left empty.
+    ''' file name without extension from the file's directory. Errors are thrown to performStep1, so
+    ''' step 1 does not validate.
     ''' </summary>
     Private Sub loadWorkSheets(ByRef dataSet As DataSet, ByVal fileName As String)
 
@@ -177,7 +177,7 @@ Public Class frmFileVirtualBook
 
             Cursor = Cursors.Default
         Catch ex As Exception
-            MessageBox.Show("No es posible obtener la lista de Hojas de Trabajo. Error: " + ex.Message)
+            Throw New Exception("No es posible obtener la lista de Hojas de Trabajo. Error: " + ex.Message)
         Finally
             Cursor = Cursors.Default
         End Try
@@ -377,7 +377,7 @@ Public Class frmFileVirtualBook
                     TexboxColumn(Index).ReadOnly = True
                     TexboxColumn(Index).Width = 80
                     TexboxColumn(Index).TextBox.MaxLength = 5
-                    TexboxColumn(Index).TextBox.ContextMenu = Me.ContextMenu1
+                    TexboxColumn(Index).TextBox.ContextMenu = Nothing
                     newStyle.GridColumnStyles.Add(TexboxColumn(Index))
                     AddHandler TexboxColumn(Index).TextBox.KeyDown, _
                         New System.Windows.Forms.KeyEventHandler(AddressOf Me.keyColumn_Keydown)
@@ -441,7 +441,7 @@ Public Class frmFileVirtualBook
             temp = plantilla.insert()
             If temp <= 0 Then
                 MessageBox.Show("Ocurrio un error al tratar de crear el Book Virtual (Insercion de Plantilla)", "Aviso")
-                Exit Function
+                Return -1
             End If
 
             ' Regresa el numero de plantilla generado para el nuevo Book Virtual a crear
@@ -457,7 +457,7 @@ Public Class frmFileVirtualBook
             If temp <= 0 Then
                 MessageBox.Show("No fue posible crear el Book Virtual", "Información", _
                                 MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Exit Function
+                Return -1
             End If
 
             ' The block key returned by insert names the new tables, for example dbENCV57 and
@@ -471,7 +471,7 @@ Public Class frmFileVirtualBook
                                          encabezadoFields, includedTypes)
 
             ' includedColumns is filled by CreateBookStructure, so this call must stay after it.
-            saveConfObject(bloque.CVE_BLOQ, templateIdX, includedColumns)
+            If retVal = 0 Then saveConfObject(bloque.CVE_BLOQ, templateIdX, includedColumns)
 
             If retVal = 0 Then
                 delEncabezado = ""
@@ -536,6 +536,7 @@ Public Class frmFileVirtualBook
         Dim listOfCols As String = ""
         Dim listOfKeyCols As String = ""
         Dim listOfColsArray() As String
+        Dim includedRows As New List(Of Integer)
         Dim totalKeyCols As Integer = 0
 
         Try
@@ -566,6 +567,7 @@ Public Class frmFileVirtualBook
                     End If
 
                     listOfCols = listOfCols + nm.Trim + ","
+                    includedRows.Add(j - 1)
 
                     Dim isKey As String = DataGrid2(j - 1, 4).ToString.Trim
                     If isKey = "SI" Then
@@ -595,7 +597,7 @@ Public Class frmFileVirtualBook
                 Dim i As Integer
                 For i = j + 1 To listOfColsArray.Length - 1
                     If listOfColsArray(j - 1).ToUpper = listOfColsArray(i - 1).ToUpper Then
-                        DataGrid2.CurrentRowIndex = j - 1
+                        DataGrid2.CurrentRowIndex = includedRows(j - 1)
                         MessageBox.Show("El nombre de la columna '" + listOfColsArray(j - 1) + "' esta repetido. Por favor cambielo", "Aviso")
                         Return False
                     End If

@@ -99,6 +99,8 @@ Public Class frmUpdateBookFromBook
                 txtKeyFieldName.Focus()
             End If
         Catch ex As Exception
+            txtBookName.Text = ""
+            MessageBox.Show("Error al obtener informacion de Book: " & ex.Message, "Error")
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -129,16 +131,17 @@ Public Class frmUpdateBookFromBook
         dtm_ds_select = New DataTable("DataSource")
         Try
             Me.Cursor = Cursors.WaitCursor
-            ' If Fill fails, the message is shown and the grid keeps its previous DataSource.
+            ' If Fill fails, the message is shown and the grid is bound to the empty table.
             myDATA.DataAdapter.Fill(dtm_ds_select)
         Catch ex As Exception
             System.Windows.Forms.MessageBox.Show("Error al obtener informacion actual de Book: " & ex.Message, "Error")
+            grid.DataSource = dtm_ds_select
             Exit Sub
         Finally
             Me.Cursor = Cursors.Default
         End Try
-        ' The grid is bound only after a successful Fill, so the row-count checks in both steps
-        ' read this table.
+        ' The grid is bound to this table, or to the empty one when Fill fails, so the row-count
+        ' checks in both steps read the chosen book.
         grid.DataSource = dtm_ds_select
         Application.DoEvents()
     End Sub
@@ -292,6 +295,8 @@ Public Class frmUpdateBookFromBook
                 txtTargetKeyFieldName.Focus()
             End If
         Catch ex As Exception
+            txtTargetBookName.Text = ""
+            MessageBox.Show("Error al obtener informacion de Book: " & ex.Message, "Error")
         Finally
             Me.Cursor = Cursors.Default
         End Try

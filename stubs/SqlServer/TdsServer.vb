@@ -8,6 +8,8 @@ Public Class TdsSession
     Private Shared ReadOnly Inv As CultureInfo = CultureInfo.InvariantCulture
     Private ReadOnly _client As TcpClient, _net As NetworkStream, _db As SqliteConnection
     Private _tranId As Long
+    ' SET XACT_ABORT ON: any error rolls back the open transaction and ends the batch.
+    Private _xactAbort As Boolean
 
     Public Sub New(client As TcpClient, dbPath As String)
         _client = client : _net = client.GetStream() : _db = OpenDb(dbPath)
@@ -41,7 +43,9 @@ Public Class TdsSession
                 Dim type As Byte, status As Byte
                 Dim msg = ReadMessage(type, status)
                 If msg Is Nothing Then Exit Do
-                ' Reset-connection bit on a pooled connection's first request: drop the session's open transaction.
+                ' Reset-connection bit on a pooled connection's first request: drop the session's open transaction
+                ' and its SET options.
+                If (status And &H8) <> 0 Then _xactAbort = False
                 If (status And &H8) <> 0 AndAlso InTransaction Then Exec(_db, "ROLLBACK")
                 Dim w As New BinaryWriter(New MemoryStream(), Encoding.Unicode)
                 Select Case type
@@ -199,8 +203,9 @@ Public Class TdsSession
         End Try
     End Sub
 
-    ''' <summary>Runs the statements of a batch, one result set or row count each; stops at the first error
-    ''' and rolls back a transaction that the batch opened.</summary>
+    ''' <summary>Runs the statements of a batch, one result set or row count each. A constraint violation
+    ''' ends only its statement, as in SQL Server; any other error, or any error under XACT_ABORT, ends the
+    ''' batch and rolls back a transaction that the batch opened (under XACT_ABORT, any open transaction).</summary>
     Private Sub Run(w As BinaryWriter, sql As String, prms As List(Of KeyValuePair(Of String, Object)), inProc As Boolean)
         Dim doneToken As Byte = If(inProc, &HFF, &HFD)
         Dim wasInTransaction = InTransaction
@@ -215,6 +220,12 @@ Public Class TdsSession
         For k = 0 To stmts.Count - 1
             Dim more As UShort = If(inProc OrElse k < stmts.Count - 1, 1US, 0US)
             Dim part As New BinaryWriter(New MemoryStream(), Encoding.Unicode)
+            Dim setting = Regex.Match(stmts(k), "^SET\s+XACT_ABORT\s+(ON|OFF)$", RegexOptions.IgnoreCase)
+            If setting.Success Then
+                _xactAbort = setting.Groups(1).Value.ToUpperInvariant() = "ON"
+                Done(w, doneToken, more, 0, 0)
+                Continue For
+            End If
             Try
                 Using cmd = _db.CreateCommand()
                     cmd.CommandText = stmts(k)
@@ -233,10 +244,11 @@ Public Class TdsSession
                 End Using
                 w.Write(CType(part.BaseStream, MemoryStream).ToArray())
             Catch ex As Exception
-                If Not wasInTransaction AndAlso InTransaction Then Exec(_db, "ROLLBACK")
+                Dim statementOnly = Not _xactAbort AndAlso TypeOf ex Is SqliteException AndAlso CType(ex, SqliteException).SqliteErrorCode = 19
+                If Not statementOnly AndAlso (_xactAbort OrElse Not wasInTransaction) AndAlso InTransaction Then Exec(_db, "ROLLBACK")
                 ErrorToken(w, ex.Message)
-                Done(w, doneToken, 2, 0, 0)
-                Exit For
+                Done(w, doneToken, If(statementOnly, 2US Or more, 2US), 0, 0)
+                If Not statementOnly Then Exit For
             End Try
         Next
     End Sub

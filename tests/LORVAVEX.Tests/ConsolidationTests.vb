@@ -70,6 +70,9 @@ Public Class ConsolidationTests
             f.Show()
             d.PickInHelp(names.Rows(0)(0).ToString)
             UI.Key(UI.Find(Of TextBox)(f, "txtMasterName"), Keys.F4)
+            ' Help opened again and cancelled: the master chosen before stays.
+            d.OnForm("FRM_AYUDA_F4", Sub(h) UI.Find(Of Button)(h, "btnCancelar").PerformClick())
+            UI.DoubleClick(UI.Find(Of TextBox)(f, "txtMasterName"))
             d.PickInHelp(names.Rows(1)(0).ToString)
             UI.DoubleClick(UI.Find(Of TextBox)(f, "txtSlaveName"))
             UI.Find(Of Button)(f, "Button1").PerformClick()
@@ -80,6 +83,22 @@ Public Class ConsolidationTests
             Assert.Equal("10100002", DirectCast(grid.DataSource, DataTable).Rows(0)("cuenta").ToString.Trim)
             Assert.Equal(1, Rows(master, "cuenta = '10100002'").Rows.Count)
         End Using
+    End Sub
+
+    ''' <summary>The master's unique key on cuentadepto refuses one of the 32 department rows (account 401010011 in
+    ''' department 0 already holds 4010100110): the merge is one transaction, so nothing is inserted and FOL_ACT stays.</summary>
+    <Fact>
+    Public Sub AnInsertThatFailsLeavesTheMasterAsItWas()
+        Dim master As Integer = NewChart(Parents)
+        TestDb.Exec("create unique index UX_dbENC" & master & " on dbENC" & master & " (cuentadepto); " &
+                    "insert into dbENC" & master & " (cve_bloq, cuenta, depto, cuentadepto) values (@p0, '401010011', '0', '4010100110')", master)
+        Dim slave As Integer = NewChart(Parents.Concat({"40101001|RENTA|8|4"}).ToArray)
+        Using f As Form = LORVAVEX.eBOOK.Start.NewScreen({"frmConsolidation", CStr(master), CStr(slave)}), d As New Dialogs
+            f.Show()
+            Assert.StartsWith("Error en funcion insertNewAccounts: ", d.Messages.Single)
+        End Using
+        Assert.Equal(0, Rows(master, "cuenta = '40101001'").Rows.Count)
+        Assert.Equal(0, CInt(TestDb.Scalar("select FOL_ACT from dbCONF_BLOQ where CVE_BLOQ = @p0", master)))
     End Sub
 
     <Fact>

@@ -108,6 +108,32 @@ Public Class ExcelImportTests
         End Using
     End Sub
 
+    ''' <summary>A template with a third prompt, picked after the one with two, shows the third box again; its help
+    ''' lists dates.</summary>
+    <Fact>
+    Public Sub NextTemplateShowsItsPromptsAndADateHelpFillsItsBox()
+        Dim other As String = TestDb.Unique("Plantilla")
+        Dim table As String = "AYU" & Prefix & "F"
+        TestDb.Exec("create table " & table & " (NUM_DOC int, FECHA datetime); insert into " & table & " values (1, @p0)", New DateTime(2024, 3, 31))
+        Dim doc As Integer = TestDb.Scalar("insert into dbCONF_DOC (DESC_DOC, COMMON_TEMPLATE, PREFIJO) values (@p0, 1, @p1); " &
+                                           "select CAST(SCOPE_IDENTITY() AS int)", other, Prefix)
+        Dim help As Integer = TestDb.Scalar("insert into dbTAB_EST (DESCRIPCION, TABLA, CAMPO1) values ('Corte', @p0, 'FECHA'); " &
+                                            "select CAST(SCOPE_IDENTITY() AS int)", table)
+        TestDb.Exec("insert into dbCONF_IMPORTEXCEL select @p0, LISTORDER, PROMPT, HELPID from dbCONF_IMPORTEXCEL where ID_DOC = " &
+                    "(select ID_DOC from dbCONF_DOC where DESC_DOC = @p1); insert into dbCONF_IMPORTEXCEL values (@p0, 3, 'Corte', @p2)", doc, Template, help)
+        Using f As Form = LORVAVEX.eBOOK.Start.NewScreen({"frmExcelImportCommon"}), d As New Dialogs
+            Prepare(f, d, Xls)
+            Assert.False(Box(f, "txtField3").Visible)
+            d.PickInHelp(other)
+            UI.Key(Box(f, "txtTemplate"), Keys.F4)
+            Assert.True(Box(f, "txtField3").Visible)
+            d.PickInHelp("2024")
+            UI.Key(Box(f, "txtField3"), Keys.F4)
+            Assert.Equal(CStr(New DateTime(2024, 3, 31)), Box(f, "txtField3").Text)
+            Assert.Empty(d.Messages)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ImportIsRefusedWithTheMessageOfEachCheck()
         Dim text As String = Path.Combine(Path.GetTempPath(), Prefix & ".xls")
