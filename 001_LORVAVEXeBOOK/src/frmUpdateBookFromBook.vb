@@ -113,6 +113,9 @@ Public Class frmUpdateBookFromBook
         Dim TEMPLATE As New CLS_BLOQUE(bookId)
         Dim tabla As String = TEMPLATE.TAB_ENC
         tabla_ = TEMPLATE.GetAllTemplateFields()
+        ' Only the header section's fields ('E') are columns of TAB_ENC.
+        tabla_.DefaultView.RowFilter = "tiposec = 'E'"
+        tabla_ = tabla_.DefaultView.ToTable()
 
         Dim sSelect As String = "select top 10 "
 

@@ -48,9 +48,12 @@ Public Class UpdateBookTests
         UI.Pump()
     End Sub
 
+    ''' <summary>A book with a key, a value and, in its detail section, a field that its header table lacks.</summary>
     Private Function Source() As String
         Dim name As String = TestDb.Unique("Origen")
-        NewBook(name, {"Clave:TEXTO", "Importe:NUMERO"}, {"A01", 150}, {"B02", 250}, {"C03", 350})
+        Dim id As Integer = NewBook(name, {"Clave:TEXTO", "Importe:NUMERO"}, {"A01", 150}, {"B02", 250}, {"C03", 350})
+        TestDb.Exec("insert into dbCONF_CAMPOS (ID_DOC, NOMBRE, COLUMNA, TIPOCAMPO, TIPOSEC) select CVE_DOC, 'Partida', 'PARTIDA', 'TEXTO', 'D' " &
+                    "from dbCONF_BLOQ where CVE_BLOQ = @p0", id)
         Return name
     End Function
 
