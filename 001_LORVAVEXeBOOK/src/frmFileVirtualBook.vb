@@ -470,10 +470,10 @@ Public Class frmFileVirtualBook
                                          totalColumns, includedColumns, _
                                          encabezadoFields, includedTypes)
 
-            ' includedColumns is filled by CreateBookStructure, so this call must stay after it.
-            If retVal = 0 Then saveConfObject(bloque.CVE_BLOQ, templateIdX, includedColumns)
-
             If retVal = 0 Then
+                ' includedColumns is filled by CreateBookStructure, so this call must stay after it.
+                saveConfObject(bloque.CVE_BLOQ, templateIdX, includedColumns)
+
                 delEncabezado = ""
                 ' Actualizar tabla de configuracion de transferencia
                 Dim col As String

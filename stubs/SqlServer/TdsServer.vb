@@ -45,8 +45,10 @@ Public Class TdsSession
                 If msg Is Nothing Then Exit Do
                 ' Reset-connection bit on a pooled connection's first request: drop the session's open transaction
                 ' and its SET options.
-                If (status And &H8) <> 0 Then _xactAbort = False
-                If (status And &H8) <> 0 AndAlso InTransaction Then Exec(_db, "ROLLBACK")
+                If (status And &H8) <> 0 Then
+                    _xactAbort = False
+                    If InTransaction Then Exec(_db, "ROLLBACK")
+                End If
                 Dim w As New BinaryWriter(New MemoryStream(), Encoding.Unicode)
                 Select Case type
                     Case &H12 ' PRELOGIN: version 15.0.2000, encryption not supported
