@@ -52,18 +52,13 @@ Partial Public Class frmExcelImportCommon
 
     Private Sub getRawDataTable(ByVal fileName As String, ByVal selectedIndex As Integer)
 
-        Dim bRet As Boolean
         Dim myWorkBook As SpreadsheetGear.IWorkbook
-        bRet = False
         Try
             Me.Cursor = Cursors.WaitCursor
             myWorkBook = SpreadsheetGear.Factory.GetWorkbook(fileName)
 
-            Dim myWorkSheet As SpreadsheetGear.IWorksheet
             Dim theDataSet As System.Data.DataSet
-            Dim i As Integer
 
-            Dim sheets As SpreadsheetGear.ISheets = myWorkBook.Sheets
             ' Duplicate header names are allowed, and cells are read as their formatted text.
             ' selectedIndex picks the sheet's table by position.
             theDataSet = myWorkBook.GetDataSet(SpreadsheetGear.Data.GetDataFlags.AllowDuplicateColumnNames Or SpreadsheetGear.Data.GetDataFlags.FormattedText)
@@ -451,7 +446,7 @@ Partial Public Class frmExcelImportCommon
     End Sub
 
     Private Sub DespliegaAyudaF4(ByVal Ctrl As Object, ByVal EsF4 As Boolean)
-        Dim tabEstAyuda As String = "", Owner As String
+        Dim tabEstAyuda As String = ""
         Dim drAyuda As DataRow, CveAyuda As String, NumDocAyuda As String
         Try
             ' Ctrl.tag holds the HelpId loaded by setConfFields. The members are resolved at run
@@ -479,10 +474,10 @@ Partial Public Class frmExcelImportCommon
 
     Private Function EncOwnerDatos_(ByVal tabEst As String) As String
         ' FUNCION QUE REGRESA EL ENCOGEDOR MAS EL NOMBRE DE LA TABLA EN ESTRUCTURA
-        Dim tblTmp, strsql As String
+        Dim strsql As String
         Dim odata As New CLS_DATA([GLOBAL].CONFIG.SystemConnectionString)
         Dim ds As New DataSet("DSOwner")
-        Dim oRow As DataRow, Cuantos As Integer
+        Dim oRow As DataRow
         Dim encOwner As String = ""
         ' Quotes are doubled to keep the name inside the literal. If several owners match, the
         ' last row wins. If none match, the result is an empty string.

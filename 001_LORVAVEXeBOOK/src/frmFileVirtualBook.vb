@@ -111,7 +111,6 @@ Public Class frmFileVirtualBook
         Dim noSheets As Integer
         Dim index As Integer
         Dim sShe As ISheets
-        Dim idx As Integer
         Dim ii As Integer
         Dim matchFound As Boolean = False
 
@@ -198,10 +197,6 @@ Public Class frmFileVirtualBook
 
         Dim selectedSheet As Integer
         Dim Index As Integer
-        Dim nCols As Integer
-
-        ' No preguntar al User el limite de Renglones a Importar
-        Dim laImportLimit As Integer = 100
 
         Try
             selectedSheet = lstSheet.SelectedIndex()
@@ -412,23 +407,13 @@ Public Class frmFileVirtualBook
         Dim plantilla As New CLS_PLANTILLA
         Dim bloque As New CLS_BLOQUE
 
-        Dim i As Integer, numBlocks As Integer, numRows As Integer
-        Dim cve_bloq_act As Integer
-        Dim delDetalle As String = ""
         Dim delEncabezado As String = ""
-        Dim detalleFields As String = ""
         Dim encabezadoFields As String = ""
-        Dim cve_bloq As Integer = 0
 
         Dim temp As Integer
         Dim nRows As Integer
-        Dim updateRelation As String = ""
         Dim includedColumns() As Integer = Nothing
-        Dim newBlockKey As String = ""
         Dim totalIncludedColumns As Integer = 0
-        Dim cve_doctoAsoc As Integer = 0
-        Dim ant_bloq As Integer = 0
-        Dim callBack As String = ""
         Dim totalColumns As Integer
         Dim includedTypes() As String = Nothing
 
@@ -825,15 +810,8 @@ Public Class frmFileVirtualBook
                                 ByRef insertFields As String, ByRef includedTypes() As String) As Integer
 
 
-        Dim summCode As Integer = 5
-        Dim detCode As Integer = 5
-        Dim summary As Integer = 20
-        Dim detail As Integer = 240
         Dim insert As Integer = 0
-        Dim response As Integer = 0
-        Dim index As Integer = 10
         Dim includedCount As Integer = 0
-        Dim currentIndex As Integer
 
 
         Try
@@ -843,7 +821,6 @@ Public Class frmFileVirtualBook
             Dim dbfName As String
             Dim v As String
 
-            Dim queries As String = ""
             Dim sqlType As String = ""
 
             bloc = book.CVE_BLOQ

@@ -1,4 +1,4 @@
-' Stand-in for SpreadsheetGear (Factory, IWorkbook, ISheets, ISheet, IWorksheet and
+' Stand-in for SpreadsheetGear (Factory, IWorkbook, ISheets, ISheet and
 ' Data.GetDataFlags), written from the calls in frmFileVirtualBook and frmExcelImportCommon.
 ' The reading of the .xls file is handed to ExcelDataReader.
 Namespace SpreadsheetGear
@@ -29,10 +29,6 @@ Namespace SpreadsheetGear
 
     Public Interface ISheet
         ReadOnly Property Name As String
-    End Interface
-
-    Public Interface IWorksheet
-        Inherits ISheet
     End Interface
 
     Friend Class Workbook
@@ -88,7 +84,7 @@ Namespace SpreadsheetGear
     End Class
 
     Friend Class Worksheet
-        Implements IWorksheet
+        Implements ISheet
 
         Public ReadOnly Property Name As String Implements ISheet.Name
         Public ReadOnly Rows As New List(Of Object())
