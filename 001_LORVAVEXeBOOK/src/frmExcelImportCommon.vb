@@ -451,10 +451,10 @@ Partial Public Class frmExcelImportCommon
         Try
             ' Ctrl.tag holds the HelpId loaded by setConfFields. The members are resolved at run
             ' time.
-            Dim XX As New CLS_TAB_EST(Ctrl.tag)
-            drAyuda = XX.showSimpleHelp()
+            Dim tabEst As New CLS_TAB_EST(Ctrl.tag)
+            drAyuda = tabEst.showSimpleHelp()
             If drAyuda Is Nothing = False Then
-                tabEstAyuda = XX.CAMPO1
+                tabEstAyuda = tabEst.CAMPO1
                 ' Strings and dates are trimmed before display. Other types are assigned as they
                 ' are.
                 Select Case drAyuda(tabEstAyuda).GetType

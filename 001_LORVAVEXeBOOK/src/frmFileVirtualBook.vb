@@ -17,7 +17,7 @@ Public Class frmFileVirtualBook
     ''' </summary>
     Dim ds As DataSet
     Dim selectable() As Integer
-    Dim TexboxColumn() As DataGridTextBoxColumn
+    Dim TextboxColumn() As DataGridTextBoxColumn
     Dim inicio As Boolean = True
     Dim ConfObject As New CLS_FILE_VIRTUAL_CNF
     Dim useConfObject As Boolean = True
@@ -299,84 +299,84 @@ Public Class frmFileVirtualBook
 
             ' Style columns are added in the same order as the table columns, so a style column's
             ' index matches its grid column number. The menu handlers depend on this when they
-            ' index TexboxColumn with CurrentCell.ColumnNumber.
-            ReDim TexboxColumn(dtColType.Columns.Count)
+            ' index TextboxColumn with CurrentCell.ColumnNumber.
+            ReDim TextboxColumn(dtColType.Columns.Count)
             For Index = 0 To dtColType.Columns.Count - 1
 
                 ' Crear 'Columna' 
                 If Index = 0 Then
-                    TexboxColumn(Index) = New DataGridTextBoxColumn()
-                    TexboxColumn(Index).HeaderText = dtColType.Columns(Index).ColumnName
-                    TexboxColumn(Index).MappingName = dtColType.Columns(Index).ColumnName
-                    TexboxColumn(Index).NullText = ""
+                    TextboxColumn(Index) = New DataGridTextBoxColumn()
+                    TextboxColumn(Index).HeaderText = dtColType.Columns(Index).ColumnName
+                    TextboxColumn(Index).MappingName = dtColType.Columns(Index).ColumnName
+                    TextboxColumn(Index).NullText = ""
                     ' Incluir, Tipo and Es Llave are read-only in the editor. Their values change
                     ' only through the key handlers and context menus, which write straight to the
                     ' grid.
-                    TexboxColumn(Index).ReadOnly = True
-                    TexboxColumn(Index).Width = 70
-                    TexboxColumn(Index).TextBox.MaxLength = 4
-                    newStyle.GridColumnStyles.Add(TexboxColumn(Index))
+                    TextboxColumn(Index).ReadOnly = True
+                    TextboxColumn(Index).Width = 70
+                    TextboxColumn(Index).TextBox.MaxLength = 4
+                    newStyle.GridColumnStyles.Add(TextboxColumn(Index))
                 End If
 
                 ' Crear 'Incluir'
                 If Index = 1 Then
-                    TexboxColumn(Index) = New DataGridTextBoxColumn()
-                    TexboxColumn(Index).HeaderText = dtColType.Columns(Index).ColumnName
-                    TexboxColumn(Index).MappingName = dtColType.Columns(Index).ColumnName
-                    TexboxColumn(Index).NullText = ""
-                    TexboxColumn(Index).ReadOnly = True
-                    TexboxColumn(Index).Width = 100
-                    TexboxColumn(Index).TextBox.MaxLength = 20
-                    TexboxColumn(Index).TextBox.ContextMenu = Me.ContextMenu2
-                    newStyle.GridColumnStyles.Add(TexboxColumn(Index))
-                    AddHandler TexboxColumn(Index).TextBox.KeyDown, _
+                    TextboxColumn(Index) = New DataGridTextBoxColumn()
+                    TextboxColumn(Index).HeaderText = dtColType.Columns(Index).ColumnName
+                    TextboxColumn(Index).MappingName = dtColType.Columns(Index).ColumnName
+                    TextboxColumn(Index).NullText = ""
+                    TextboxColumn(Index).ReadOnly = True
+                    TextboxColumn(Index).Width = 100
+                    TextboxColumn(Index).TextBox.MaxLength = 20
+                    TextboxColumn(Index).TextBox.ContextMenu = Me.ContextMenu2
+                    newStyle.GridColumnStyles.Add(TextboxColumn(Index))
+                    AddHandler TextboxColumn(Index).TextBox.KeyDown, _
                     New System.Windows.Forms.KeyEventHandler(AddressOf Me.IncColumn_Keydown)
-                    AddHandler TexboxColumn(Index).TextBox.Leave, _
+                    AddHandler TextboxColumn(Index).TextBox.Leave, _
                     New System.EventHandler(AddressOf Me.IncColumn_LEAVE)
                 End If
 
                 ' Crear 'Nombre Campo'
                 If Index = 2 Then
-                    TexboxColumn(Index) = New DataGridTextBoxColumn()
-                    TexboxColumn(Index).HeaderText = dtColType.Columns(Index).ColumnName
-                    TexboxColumn(Index).MappingName = dtColType.Columns(Index).ColumnName
-                    TexboxColumn(Index).NullText = ""
-                    TexboxColumn(Index).Width = 200
-                    TexboxColumn(Index).TextBox.MaxLength = 50
-                    newStyle.GridColumnStyles.Add(TexboxColumn(Index))
+                    TextboxColumn(Index) = New DataGridTextBoxColumn()
+                    TextboxColumn(Index).HeaderText = dtColType.Columns(Index).ColumnName
+                    TextboxColumn(Index).MappingName = dtColType.Columns(Index).ColumnName
+                    TextboxColumn(Index).NullText = ""
+                    TextboxColumn(Index).Width = 200
+                    TextboxColumn(Index).TextBox.MaxLength = 50
+                    newStyle.GridColumnStyles.Add(TextboxColumn(Index))
                 End If
 
                 ' Crear 'Tipo'
                 If Index = 3 Then
-                    TexboxColumn(Index) = New DataGridTextBoxColumn()
-                    TexboxColumn(Index).HeaderText = dtColType.Columns(Index).ColumnName
-                    TexboxColumn(Index).MappingName = dtColType.Columns(Index).ColumnName
-                    TexboxColumn(Index).NullText = ""
-                    TexboxColumn(Index).ReadOnly = True
-                    TexboxColumn(Index).Width = 100
-                    TexboxColumn(Index).TextBox.MaxLength = 20
-                    TexboxColumn(Index).TextBox.ContextMenu = Me.ContextMenu1
-                    newStyle.GridColumnStyles.Add(TexboxColumn(Index))
-                    AddHandler TexboxColumn(Index).TextBox.KeyDown, _
+                    TextboxColumn(Index) = New DataGridTextBoxColumn()
+                    TextboxColumn(Index).HeaderText = dtColType.Columns(Index).ColumnName
+                    TextboxColumn(Index).MappingName = dtColType.Columns(Index).ColumnName
+                    TextboxColumn(Index).NullText = ""
+                    TextboxColumn(Index).ReadOnly = True
+                    TextboxColumn(Index).Width = 100
+                    TextboxColumn(Index).TextBox.MaxLength = 20
+                    TextboxColumn(Index).TextBox.ContextMenu = Me.ContextMenu1
+                    newStyle.GridColumnStyles.Add(TextboxColumn(Index))
+                    AddHandler TextboxColumn(Index).TextBox.KeyDown, _
                         New System.Windows.Forms.KeyEventHandler(AddressOf Me.typeColumn_Keydown)
-                    AddHandler TexboxColumn(Index).TextBox.Leave, _
+                    AddHandler TextboxColumn(Index).TextBox.Leave, _
                         New System.EventHandler(AddressOf Me.IncColumn_LEAVE)
                 End If
 
                 ' Crear 'Es Llave'
                 If Index = 4 Then
-                    TexboxColumn(Index) = New DataGridTextBoxColumn()
-                    TexboxColumn(Index).HeaderText = dtColType.Columns(Index).ColumnName
-                    TexboxColumn(Index).MappingName = dtColType.Columns(Index).ColumnName
-                    TexboxColumn(Index).NullText = ""
-                    TexboxColumn(Index).ReadOnly = True
-                    TexboxColumn(Index).Width = 80
-                    TexboxColumn(Index).TextBox.MaxLength = 5
-                    TexboxColumn(Index).TextBox.ContextMenu = Nothing
-                    newStyle.GridColumnStyles.Add(TexboxColumn(Index))
-                    AddHandler TexboxColumn(Index).TextBox.KeyDown, _
+                    TextboxColumn(Index) = New DataGridTextBoxColumn()
+                    TextboxColumn(Index).HeaderText = dtColType.Columns(Index).ColumnName
+                    TextboxColumn(Index).MappingName = dtColType.Columns(Index).ColumnName
+                    TextboxColumn(Index).NullText = ""
+                    TextboxColumn(Index).ReadOnly = True
+                    TextboxColumn(Index).Width = 80
+                    TextboxColumn(Index).TextBox.MaxLength = 5
+                    TextboxColumn(Index).TextBox.ContextMenu = Nothing
+                    newStyle.GridColumnStyles.Add(TextboxColumn(Index))
+                    AddHandler TextboxColumn(Index).TextBox.KeyDown, _
                         New System.Windows.Forms.KeyEventHandler(AddressOf Me.keyColumn_Keydown)
-                    AddHandler TexboxColumn(Index).TextBox.Leave, _
+                    AddHandler TextboxColumn(Index).TextBox.Leave, _
                         New System.EventHandler(AddressOf Me.IncColumn_LEAVE)
                 End If
 
@@ -407,7 +407,7 @@ Public Class frmFileVirtualBook
         Dim plantilla As New CLS_PLANTILLA
         Dim bloque As New CLS_BLOQUE
 
-        Dim delEncabezado As String = ""
+        Dim sqlConfTransf As String = ""
         Dim encabezadoFields As String = ""
 
         Dim temp As Integer
@@ -459,7 +459,7 @@ Public Class frmFileVirtualBook
                 ' includedColumns is filled by CreateBookStructure, so this call must stay after it.
                 saveConfObject(bloque.CVE_BLOQ, templateIdX, includedColumns)
 
-                delEncabezado = ""
+                sqlConfTransf = ""
                 ' Actualizar tabla de configuracion de transferencia
                 Dim col As String
                 ' Builds one INSERT per key column into a single batch string. Single quotes are
@@ -467,14 +467,14 @@ Public Class frmFileVirtualBook
                 ' element left by Split is skipped by the length check.
                 For Each col In keyColNames
                     If col.Trim.Length > 0 Then
-                        delEncabezado = delEncabezado & _
+                        sqlConfTransf = sqlConfTransf & _
                             "INSERT INTO dbCONF_TRANSFVIRTUAL(UCVE_BLOQ, UKEYCOL, UUSE_FILE,UFILE_NAME,UWORK_SHEET) VALUES(" & _
                             bloque.CVE_BLOQ & ",'" & col.Replace("'", "''") & "',1,'" & txtFileName.Text.Trim.Replace("'", "''") & "','" & _
                             lstSheet.Items(lstSheet.SelectedIndex).ToString.Replace("'", "''") & "');" & vbCrLf
                     End If
                 Next
                 Try
-                    nRows = SqlHelper.ExecuteNonQuery(delEncabezado, CONFIG.SystemConnectionString)
+                    nRows = SqlHelper.ExecuteNonQuery(sqlConfTransf, CONFIG.SystemConnectionString)
 
                     If nRows < 0 Then
                         MessageBox.Show("Ocurrió un error al crear la tabla de configuración de transferencia, por lo que no es posible continuar. ", _
@@ -815,7 +815,7 @@ Public Class frmFileVirtualBook
 
 
         Try
-            Dim slqStr As String
+            Dim sqlStr As String
             Dim bloc As Integer
             Dim i As Integer
             Dim dbfName As String
@@ -826,7 +826,7 @@ Public Class frmFileVirtualBook
             bloc = book.CVE_BLOQ
 
             ' 1. CREAR FORMA
-            slqStr = "CREATE TABLE dbENCV" & bloc & " (" & book.sqlCamposENC
+            sqlStr = "CREATE TABLE dbENCV" & bloc & " (" & book.sqlCamposENC
 
             ' Localizar selecciones del User (Columnas a incluir)
             For i = 1 To DataGrid2.DataSource.count()
@@ -864,28 +864,28 @@ Public Class frmFileVirtualBook
 
                     ' The field name is bracket-quoted, with any ] doubled so it stays inside the
                     ' identifier. Example: a]b becomes [a]]b] varchar(1000) null.
-                    slqStr = slqStr & ",[" & dbfName.Replace("]", "]]") & "] " & sqlType & " null"
+                    sqlStr = sqlStr & ",[" & dbfName.Replace("]", "]]") & "] " & sqlType & " null"
                     insertFields = insertFields + "," + dbfName
                     includedCount = includedCount + 1
                 End If
             Next
 
-            slqStr = slqStr & ");"
+            sqlStr = sqlStr & ");"
             totalIncludedColumns = includedCount
             totalColumns = DataGrid2.DataSource.count()
 
             ' 2. CREAR DETALLE
-            slqStr = slqStr & "CREATE TABLE dbDETV" & bloc & " (" & _
+            sqlStr = sqlStr & "CREATE TABLE dbDETV" & bloc & " (" & _
                         book.sqlCamposDET & ");"
 
-            slqStr = slqStr & "UPDATE dbCONF_BLOQ set FOL_ACT=1 Where cve_bloq=" & bloc & ";"
+            sqlStr = sqlStr & "UPDATE dbCONF_BLOQ set FOL_ACT=1 Where cve_bloq=" & bloc & ";"
 
-            slqStr = slqStr & "insert into dbMAESTRA (cve_bloq,id_doc,tab_enc,tab_det) values " & _
+            sqlStr = sqlStr & "insert into dbMAESTRA (cve_bloq,id_doc,tab_enc,tab_det) values " & _
                     "(" & bloc & "," & templateCode & ",'dbENCV" & bloc & "','dbDETV" & bloc & "');"
 
             ' All statements go to the server as one batch. Any exception is shown and turned into
             ' -1; otherwise the result is 0, whatever the row count.
-            insert = SqlHelper.ExecuteNonQuery(slqStr, CONFIG.SystemConnectionString)
+            insert = SqlHelper.ExecuteNonQuery(sqlStr, CONFIG.SystemConnectionString)
             Return 0
 
         Catch ex As Exception
@@ -934,7 +934,7 @@ Public Class frmFileVirtualBook
     ''' <summary>
     ''' The form closes at once when no book id is configured.
     ''' </summary>
-    Private Sub frmExcelImport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmFileVirtualBook_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         FormNameBarStaticItem.Caption = Name
 
         txtTemplate.Tag = ""
@@ -959,13 +959,13 @@ Public Class frmFileVirtualBook
     Private Sub MenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem1.Click, _
         MenuItem4.Click, MenuItem3.Click, MenuItem2.Click
         DataGrid2(DataGrid2.CurrentRowIndex, DataGrid2.CurrentCell.ColumnNumber) = DirectCast(sender, MenuItem).Text
-        TexboxColumn(DataGrid2.CurrentCell.ColumnNumber).TextBox.Text = DirectCast(sender, MenuItem).Text
+        TextboxColumn(DataGrid2.CurrentCell.ColumnNumber).TextBox.Text = DirectCast(sender, MenuItem).Text
     End Sub
 
     Private Sub MenuItem5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem5.Click, _
         MenuItem6.Click
         DataGrid2(DataGrid2.CurrentRowIndex, DataGrid2.CurrentCell.ColumnNumber) = DirectCast(sender, MenuItem).Text
-        TexboxColumn(DataGrid2.CurrentCell.ColumnNumber).TextBox.Text = DirectCast(sender, MenuItem).Text
+        TextboxColumn(DataGrid2.CurrentCell.ColumnNumber).TextBox.Text = DirectCast(sender, MenuItem).Text
     End Sub
 
     ''' <summary>
@@ -1091,7 +1091,7 @@ Public Class frmFileVirtualBook
     ''' Runs only on the first activation. Creating an empty workbook checks that SpreadsheetGear
     ''' can be loaded; if it fails, the form is disposed.
     ''' </summary>
-    Private Sub frmExcelImport_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub frmFileVirtualBook_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         If inicio Then
             inicio = False
             Cursor = Cursors.WaitCursor
@@ -1114,7 +1114,7 @@ Public Class frmFileVirtualBook
     ''' <summary>
     ''' Escape closes the wizard at once, without asking.
     ''' </summary>
-    Private Sub frmExcelImport_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmFileVirtualBook_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then
             Me.Dispose()
         End If

@@ -20,7 +20,7 @@ Public Class frmUpdateBookFromBook
 
     Dim ds As DataSet
     Dim selectable() As Integer
-    Dim TexboxColumn As DataGridTextBoxColumn()
+    Dim TextboxColumn As DataGridTextBoxColumn()
     Dim inicio As Boolean = True
 
     Dim useConfObject As Boolean = True
