@@ -145,7 +145,7 @@ Public Class frmConsolidation
                 ' company catalog rows for that CLAVEHOTEL with NUM_DOC > 0.
                 If catEmpresa.Trim <> "" And cveEmpresa.Trim <> "" Then
                     Dim objBookMaster As New BusinessLayer.CLS_Book
-                    Dim objBook As New EntityObjects.CLS_BookInfo
+                    Dim objBook As EntityObjects.CLS_BookInfo
                     '----
                     objBook = objBookMaster.GetBook(catEmpresa.Trim)
                     '---
@@ -199,26 +199,16 @@ Public Class frmConsolidation
 
         Try
             dt = PROCNASA.DataAccess.SqlHelper.ExecuteDatatable(sqlSelect, PROCNASA.[GLOBAL].CONFIG.SystemConnectionString)
-            Dim dc As DataColumn
-
             ' These columns must exist before getAccAncestors fills them; insertNewAccounts reads
             ' all eight.
-            dc = New DataColumn("cta1")
-            dt.Columns.Add(dc)
-            dc = New DataColumn("cta2")
-            dt.Columns.Add(dc)
-            dc = New DataColumn("cta3")
-            dt.Columns.Add(dc)
-            dc = New DataColumn("cta4")
-            dt.Columns.Add(dc)
-            dc = New DataColumn("cta5")
-            dt.Columns.Add(dc)
-            dc = New DataColumn("cta6")
-            dt.Columns.Add(dc)
-            dc = New DataColumn("cta7")
-            dt.Columns.Add(dc)
-            dc = New DataColumn("cta8")
-            dt.Columns.Add(dc)
+            dt.Columns.Add("cta1")
+            dt.Columns.Add("cta2")
+            dt.Columns.Add("cta3")
+            dt.Columns.Add("cta4")
+            dt.Columns.Add("cta5")
+            dt.Columns.Add("cta6")
+            dt.Columns.Add("cta7")
+            dt.Columns.Add("cta8")
             ' getAccAncestors shows its own errors and then sets dt to Nothing, so no account is
             ' inserted with partial descriptions.
             getAccAncestors(dt)
@@ -577,8 +567,7 @@ Public Class frmConsolidation
         ' Non-numeric or out-of-range ids become 0, which leaves the field blank.
         If IsNumeric(sMasterBook) Then
             Try
-                Dim x As Integer = CInt(sMasterBook)
-                MasterBookIdReq = x
+                MasterBookIdReq = CInt(sMasterBook)
             Catch ex As Exception
 
                 MasterBookIdReq = 0
@@ -589,8 +578,7 @@ Public Class frmConsolidation
 
         If IsNumeric(sNewBook) Then
             Try
-                Dim x As Integer = CInt(sNewBook)
-                NewBookIdReq = x
+                NewBookIdReq = CInt(sNewBook)
             Catch ex As Exception
 
                 NewBookIdReq = 0
@@ -626,8 +614,7 @@ Public Class frmConsolidation
         If txtSlaveName.Tag > 0 And txtMasterName.Tag > 0 Then
             nonInteractiveMode = True
 
-            Dim i As Integer
-            i = startProcess()
+            startProcess()
 
 
             ' The result of startProcess is not checked; the form closes whether the merge

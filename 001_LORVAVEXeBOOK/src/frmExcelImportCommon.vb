@@ -467,7 +467,7 @@ Partial Public Class frmExcelImportCommon
                 End Select
             End If
         Catch ex As Exception
-            MessageBox.Show("Error en la función DespliegaAyudaF4(): " & ex.Message & " : " & Chr(13) & Chr(10) & ex.StackTrace, "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show("Error en la función DespliegaAyudaF4(): " & ex.Message & " : " & vbCrLf & ex.StackTrace, "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Finally
         End Try
     End Sub
@@ -517,7 +517,7 @@ Partial Public Class frmExcelImportCommon
         If Char.IsControl(e.KeyChar) = False Then
             e.Handled = True
         Else
-            If e.KeyChar = Chr(8) Then
+            If e.KeyChar = vbBack Then
                 e.Handled = True
             Else
             End If
@@ -657,7 +657,7 @@ Partial Public Class frmExcelImportCommon
         If Char.IsControl(e.KeyChar) = False Then
             e.Handled = True
         Else
-            If e.KeyChar = Chr(8) Then
+            If e.KeyChar = vbBack Then
                 e.Handled = True
             Else
             End If
@@ -673,8 +673,6 @@ Partial Public Class frmExcelImportCommon
         Dim totalCaracteres As Integer
         totalCaracteres = 4
 
-        totalCaracteres = 4
-
         If s.Length > totalCaracteres Then
             Return s.Substring(0, totalCaracteres)
         ElseIf s.Length < totalCaracteres Then
@@ -688,7 +686,7 @@ Partial Public Class frmExcelImportCommon
         If Not fileChecked() Then Exit Sub
         ' The file opens outside this form, and changes count only if the user saves them
         ' before continuing.
-        MessageBox.Show("A continuacion se abrira el archivo de Excel o DBF." & Chr(13) & Chr(10) & "Si requiere hacer modificaciones no olvide salvarlas y cerrar Excel o el programa que este usando." & Chr(13) & Chr(10) & "Al terminar presione el boton 'Continuar'", "Aviso")
+        MessageBox.Show("A continuacion se abrira el archivo de Excel o DBF." & vbCrLf & "Si requiere hacer modificaciones no olvide salvarlas y cerrar Excel o el programa que este usando." & vbCrLf & "Al terminar presione el boton 'Continuar'", "Aviso")
         CLS_EXCEL_SUPPORT.showExcelFile(Me.txtFileName.Text.Trim)
     End Sub
 

@@ -448,7 +448,6 @@ Public Class frmFileVirtualBook
             ' The block key returned by insert names the new tables, for example dbENCV57 and
             ' dbDETV57 for key 57.
             bloque.CVE_BLOQ = temp
-            retVal = 0
 
             retVal = CreateBookStructure(bloque, templateIdX, _
                                          totalIncludedColumns, _
@@ -459,7 +458,6 @@ Public Class frmFileVirtualBook
                 ' includedColumns is filled by CreateBookStructure, so this call must stay after it.
                 saveConfObject(bloque.CVE_BLOQ, templateIdX, includedColumns)
 
-                sqlConfTransf = ""
                 ' Actualizar tabla de configuracion de transferencia
                 Dim col As String
                 ' Builds one INSERT per key column into a single batch string. Single quotes are
