@@ -1,7 +1,7 @@
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook
 
 ''' <summary>
-''' Consolidation of charts of accounts (frmConsolidation), jobs B1 and B2.
+''' Consolidation of charts of accounts (frmConsolidation), by hand and unattended.
 ''' </summary>
 Public Class ConsolidationTests
 

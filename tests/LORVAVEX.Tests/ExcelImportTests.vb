@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Job B5 (frmExcelImportCommon: import an Excel file with a common template), acted on as a user does. The sheet of
+''' frmExcelImportCommon (import an Excel file with a common template), acted on as a user does. The sheet of
 ''' Data/ExcelImport.xls: Cliente (text), Importe (numbers), Fecha (dates), three rows.
 ''' </summary>
 Public Class ExcelImportTests

@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' EjecutaReportes (jobs R1-R4) through its own Sub Main: the report's rows in the result window, the count in
+''' EjecutaReportes through its own Sub Main: the report's rows in the result window, the count in
 ''' RP100010, the messages of the error paths. Branches that reach End run in a child process (DialogRunner).
 ''' </summary>
 Public Class ReportTests
@@ -44,7 +44,7 @@ Public Class ReportTests
 
     <Fact>
     Public Sub RunsReportWithTheFiltersOfTheCommandLine()
-        Dim tag As String = TestDb.Unique("R1")
+        Dim tag As String = TestDb.Unique("Filtros")
         Dim a As String = NewUser(tag, "A"), b As String = NewUser(tag, "A")
         NewUser(tag, "B")
         Dim id As Integer = NewReport("select LOGIN, INICIALES from dbUSUARIOS where NOMBRE = @FILTRO1 and INICIALES = @FILTRO2 and @FILTRO3 is null order by LOGIN")
@@ -61,7 +61,7 @@ Public Class ReportTests
         TestDb.Exec("insert into dbSESS_VARS (SESSION_ID, VAR_NAME, VAR_VALUE) values (@p0, 'X', 'del documento'), (@p1, 'Y', 'de otro')", doc, doc + 1)
         Dim id As Integer = NewReport("select VAR_NAME, VAR_VALUE from dbSESS_VARS where SESSION_ID = @NUM_DOC")
         Using d As New Dialogs
-            Assert.Equal({"X|del documento", "Registros: 1"}, Run(d, id, NewUser("R2", "R"), "pw", "REPORTE=" & id & "&NUM_DOC=" & doc))
+            Assert.Equal({"X|del documento", "Registros: 1"}, Run(d, id, NewUser("Argumento", "R"), "pw", "REPORTE=" & id & "&NUM_DOC=" & doc))
         End Using
     End Sub
 
@@ -69,13 +69,13 @@ Public Class ReportTests
     Public Sub PlainIdArgumentRunsTheReport()
         Dim id As Integer = NewReport("select LOGIN from dbUSUARIOS where LOGIN = 'LORVAVEX'")
         Using d As New Dialogs
-            Assert.Equal({"LORVAVEX", "Registros: 1"}, Run(d, id, NewUser("R2", "R"), "pw", CStr(id)))
+            Assert.Equal({"LORVAVEX", "Registros: 1"}, Run(d, id, NewUser("Argumento", "R"), "pw", CStr(id)))
         End Using
     End Sub
 
     <Fact>
     Public Sub SessionGivesReportAndFilters()
-        Dim tag As String = TestDb.Unique("R3")
+        Dim tag As String = TestDb.Unique("Sesion")
         Dim a As String = NewUser(tag, "S")
         Dim id As Integer = NewReport("select LOGIN from dbUSUARIOS where NOMBRE = @FILTRO1")
         Dim session As Integer = Rnd.Next(100000, 1000000000)
@@ -88,7 +88,7 @@ Public Class ReportTests
     <Fact>
     Public Sub WrongPasswordRunsNothingAndUnknownReportGivesMessage()
         Dim id As Integer = NewReport("select LOGIN from dbUSUARIOS")
-        Dim user As String = NewUser("R4", "R")
+        Dim user As String = NewUser("Errores", "R")
         Using d As New Dialogs
             Assert.Null(Run(d, id, user, "otra", CStr(id)))
             Assert.Equal({"El usuario no existe"}, d.Messages)
@@ -104,7 +104,7 @@ Public Class ReportTests
     Public Sub FailingQueryGivesMessage()
         Dim id As Integer = NewReport("select * from dbNO_EXISTE")
         Using d As New Dialogs
-            Assert.Null(Run(d, id, NewUser("R4", "R"), "pw", CStr(id)))
+            Assert.Null(Run(d, id, NewUser("Errores", "R"), "pw", CStr(id)))
             Assert.StartsWith("Error al ejecutar el reporte: ", d.Messages.Single)
         End Using
     End Sub
@@ -120,7 +120,7 @@ Public Class ReportTests
     ''' <summary>REPORTE=abc ends the program (End): run in a child process that prints what it shows.</summary>
     <Fact>
     Public Sub BadReporteArgumentEndsWithMessage()
-        Dim p As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DialogRunner.exe") & """ " & NewUser("R4", "R") & " pw REPORTE=abc") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim p As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DialogRunner.exe") & """ " & NewUser("Errores", "R") & " pw REPORTE=abc") With {.UseShellExecute = False, .RedirectStandardOutput = True}
         Using proc As Process = Process.Start(p)
             Dim output As String = proc.StandardOutput.ReadToEnd
             proc.WaitForExit()

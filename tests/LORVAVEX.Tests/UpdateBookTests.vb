@@ -2,7 +2,7 @@ Imports System.IO
 Imports LORVAVEX.eBOOK
 
 ''' <summary>
-''' Job B4 (frmUpdateBookFromBook: update one book from another) and job B6 (its documentation button), acted on as
+''' frmUpdateBookFromBook (update one book from another) and its documentation button, acted on as
 ''' a user does: books, keys and fields picked with F4, then Continuar.
 ''' </summary>
 Public Class UpdateBookTests

@@ -4,7 +4,7 @@ Imports LORVAVEX.eBOOK
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook
 
 ''' <summary>
-''' Job B3 (frmFileVirtualBook: a virtual book made from an Excel 97-2003 or DBF file), driven through the wizard's
+''' frmFileVirtualBook (a virtual book made from an Excel 97-2003 or DBF file), driven through the wizard's
 ''' pages with its NextButton as a user does, and the file checks and DBF reading it relies on.
 ''' </summary>
 Public Class VirtualBookTests
