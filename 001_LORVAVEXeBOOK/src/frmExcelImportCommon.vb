@@ -473,7 +473,7 @@ Partial Public Class frmExcelImportCommon
     End Sub
 
     Private Function EncOwnerDatos_(ByVal tabEst As String) As String
-        ' FUNCION QUE REGRESA EL ENCOGEDOR MAS EL NOMBRE DE LA TABLA EN ESTRUCTURA
+        ' FUNCION QUE REGRESA EL OWNER MAS EL NOMBRE DE LA TABLA EN ESTRUCTURA
         Dim strsql As String
         Dim odata As New CLS_DATA([GLOBAL].CONFIG.SystemConnectionString)
         Dim ds As New DataSet("DSOwner")
