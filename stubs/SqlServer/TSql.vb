@@ -72,6 +72,8 @@ Public Module TSql
             ' Text columns compare as SQL Server's default collation does: ignoring case and trailing spaces.
             s = Regex.Replace(s, "\b(n?varchar|n?char|n?text)\b(\s*\(\s*(\d+|max)\s*\))?",
                               Function(t) t.Groups(1).Value & If(t.Groups(3).Value.ToLowerInvariant() = "max", "", t.Groups(2).Value) & " COLLATE SQLSERVER", Opts)
+            ' Date columns compare with text as dates, as SQL Server converts the text to the column's type.
+            s = Regex.Replace(s, "\b(small)?datetime\b", "$0 COLLATE SQLDATE", Opts)
         End If
         Return s
     End Function

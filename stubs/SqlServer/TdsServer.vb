@@ -20,8 +20,16 @@ Public Class TdsSession
         Dim db As New SqliteConnection("Data Source=" & path & ";Pooling=False;Default Timeout=30")
         db.Open()
         db.CreateCollation("SQLSERVER", Function(a, b) String.Compare(a.TrimEnd(" "c), b.TrimEnd(" "c), Inv, CompareOptions.IgnoreCase))
+        db.CreateCollation("SQLDATE", AddressOf CompareDates)
         Exec(db, "PRAGMA journal_mode=WAL; PRAGMA busy_timeout=30000;")
         Return db
+    End Function
+
+    ''' <summary>Compares as dates when both texts read as dates (month before day, as under us_english), else as text.</summary>
+    Private Shared Function CompareDates(a As String, b As String) As Integer
+        Dim x, y As DateTime
+        If DateTime.TryParse(a, Inv, DateTimeStyles.None, x) AndAlso DateTime.TryParse(b, Inv, DateTimeStyles.None, y) Then Return x.CompareTo(y)
+        Return String.CompareOrdinal(a, b)
     End Function
 
     Public Shared Sub Exec(db As SqliteConnection, sql As String)

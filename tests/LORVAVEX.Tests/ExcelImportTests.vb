@@ -109,9 +109,9 @@ Public Class ExcelImportTests
     End Sub
 
     ''' <summary>A template with a third prompt, picked after the one with two, shows the third box again; its help
-    ''' lists dates.</summary>
+    ''' lists dates, and the date it puts in the box is a valid value for the book.</summary>
     <Fact>
-    Public Sub NextTemplateShowsItsPromptsAndADateHelpFillsItsBox()
+    Public Sub NextTemplateShowsItsPromptsAndTheDateItsHelpPutsInTheBoxIsAccepted()
         Dim other As String = TestDb.Unique("Plantilla")
         Dim table As String = "AYU" & Prefix & "F"
         TestDb.Exec("create table " & table & " (NUM_DOC int, FECHA datetime); insert into " & table & " values (1, @p0)", New DateTime(2024, 3, 31))
@@ -130,7 +130,11 @@ Public Class ExcelImportTests
             d.PickInHelp("2024")
             UI.Key(Box(f, "txtField3"), Keys.F4)
             Assert.Equal(CStr(New DateTime(2024, 3, 31)), Box(f, "txtField3").Text)
-            Assert.Empty(d.Messages)
+            Box(f, "txtField1").Text = "Norte"
+            Box(f, "txtField2").Text = "7"
+            Click(f, "btnCalcs")
+            Click(f, "btnImport")
+            Assert.Equal({"Se importaron 3 registros al book '" & Prefix & "Nort7   " & Left(CStr(New DateTime(2024, 3, 31)), 4) & "'"}, d.Messages)
         End Using
     End Sub
 
